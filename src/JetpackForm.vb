@@ -270,14 +270,15 @@ Partial Public Class JetpackForm
             ' Opened relative to the current directory. At least 20 lines are read.
             Dim sr As StreamReader = File.OpenText("top_scores.dat")
             count = 0
-            Dim notEndOfLine As Integer
+            Dim notEndOfLine As Double
             Do
-                notEndOfLine = CInt(Val(sr.ReadLine))
+                notEndOfLine = Val(sr.ReadLine)
                 count += 1
             Loop Until count = 20
             sr.Close()
 
-            ' Only the 20th line survives the read loop, and this run is measured against it.
+            ' Only the 20th line survives the read loop, and this run is measured against it,
+            ' fraction and all, as FindTopScores measures it.
             ' Beating it marks the run as a table candidate (scorePlacement 9). Otherwise
             ' scorePlacement stays 10, which matches no row index 0 to 9, so no row is
             ' highlighted.

@@ -383,6 +383,7 @@ Partial Public Class JetpackForm
                     Else
                         e.Graphics.DrawImage(heroImage, heroPosition)
                     End If
+                    heroImage.Dispose()
                 End If
             Else
                 Dim leftHeadImage As New Bitmap(leftHead)
@@ -401,6 +402,9 @@ Partial Public Class JetpackForm
                 If Math.Abs(leftHeadPosition.X - rightHeadPosition.X) = 17 Then
                     e.Graphics.DrawImage(explode, heroPosition)
                 End If
+                leftHeadImage.Dispose()
+                rightHeadImage.Dispose()
+                bodyImage.Dispose()
             End If
 
             ' Flames are drawn on the side opposite the movement and only while there is fuel.
@@ -412,6 +416,7 @@ Partial Public Class JetpackForm
                 ElseIf heroDirection(0) = "r"c Then
                     e.Graphics.DrawImage(horFireImage, heroPosition.X - 20, heroPosition.Y + 25)
                 End If
+                horFireImage.Dispose()
 
                 Dim verFireImage As New Bitmap(fire(switchFire))
                 If heroDirection(1) = "u"c Then
@@ -421,6 +426,7 @@ Partial Public Class JetpackForm
                     verFireImage.RotateFlip(RotateFlipType.Rotate90FlipNone)
                     e.Graphics.DrawImage(verFireImage, heroPosition.X + 18, heroPosition.Y - 20)
                 End If
+                verFireImage.Dispose()
             End If
 
             e.Graphics.DrawRectangle(New Pen(Color.White, 1), New Rectangle(10, 10, 101, 18))

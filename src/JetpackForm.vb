@@ -139,7 +139,7 @@ Partial Public Class JetpackForm
         End If
     End Sub
 
-    Private Sub BugZapperForm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub JetpackForm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         'get user name to put in to the top scores list
         If enterName = True Then
             ' Backspace, Tab and Enter are never added to the name. Backspace removes the last

@@ -270,9 +270,9 @@ Partial Public Class JetpackForm
             ' Opened relative to the current directory. At least 20 lines are read.
             Dim sr As StreamReader = File.OpenText("top_scores.dat")
             count = 0
-            Dim notEndOfLine As Double
+            Dim tenthScore As Double
             Do
-                notEndOfLine = Val(sr.ReadLine)
+                tenthScore = Val(sr.ReadLine)
                 count += 1
             Loop Until count = 20
             sr.Close()
@@ -282,7 +282,7 @@ Partial Public Class JetpackForm
             ' Beating it marks the run as a table candidate (scorePlacement 9). Otherwise
             ' scorePlacement stays 10, which matches no row index 0 to 9, so no row is
             ' highlighted.
-            If timeElapsed > notEndOfLine Then
+            If timeElapsed > tenthScore Then
                 scorePlacement = 9
             Else
                 ' A single space keeps playerName non-empty, so the name prompt at frame 125
@@ -632,21 +632,21 @@ Partial Public Class JetpackForm
         'randomize horizontal rock positions
         Dim cRandom As New Random 'make a random class
         count = 0
-        Dim comparisonInt As Integer
+        Dim comparisonIndex As Integer
         Do
             If count <> 0 Then 'for all but the first rock
-                comparisonInt = count - 1 'used to compare to next rock
+                comparisonIndex = count - 1 'used to compare to next rock
             Else
                 ' Rock 0 is compared with rock 10 before rock 10 has been given an X, so at
                 ' that point it is compared against the default 0.
-                comparisonInt = 10 'used to compare first rock to last rock
+                comparisonIndex = 10 'used to compare first rock to last rock
             End If
             Do
                 ' Random.Next excludes its upper bound, so X falls in 0 to 924. The retry loop
                 ' repeats until this rock is at least 100 px from the rock it is compared
                 ' with.
                 rockPosition(count).X = cRandom.Next(0, 925) 'get random x between 0 and 925
-            Loop Until Math.Abs(rockPosition(count).X - rockPosition(comparisonInt).X) >= 100 'if gap between rocks is at least 100 pixels then they dont overlap.  Exit the loop
+            Loop Until Math.Abs(rockPosition(count).X - rockPosition(comparisonIndex).X) >= 100 'if gap between rocks is at least 100 pixels then they dont overlap.  Exit the loop
             count += 1
         Loop Until count = 11
         ' Next(0, 3) returns 0, 1 or 2, so each entry side has a one-in-three chance.

@@ -8,18 +8,18 @@ Public Class MoveRock
         'if a rock gets too low just reset it position and choose a new random location for it
         If position(index).Y >= 843 Then
             Dim rockReset As Random = New Random
-            Dim x As Integer
+            Dim comparisonIndex As Integer
 
             position(index).Y = -100
             If index <> 0 Then
-                x = index - 1
+                comparisonIndex = index - 1
             Else
-                x = 10
+                comparisonIndex = 10
             End If
 
             Do
                 position(index).X = rockReset.Next(0, 925)
-            Loop Until Math.Abs(position(index).X - (position(x).X)) >= 100
+            Loop Until Math.Abs(position(index).X - (position(comparisonIndex).X)) >= 100
         Else
             position(index).Y += 4
         End If

@@ -6,7 +6,7 @@ Public Class StartOver
     ''' </summary>
     Sub Reset(ByRef heroPosition As Point, ByRef rockPosition() As Point, ByRef fuelPosition As Point, ByRef leftHeadPosition As Point, ByRef rightHeadPosition As Point, ByRef invulnerability As Integer, ByRef healthAmount As Integer, ByRef fuelAmount As Integer, ByRef heroSpeed() As Decimal, ByRef timeElapsed As Decimal, ByRef heroDirection() As Char, ByRef fuelDirection As Char, ByRef upPressed As Boolean, ByRef downPressed As Boolean, ByRef leftPressed As Boolean, ByRef rightPressed As Boolean, ByRef heroFaceLeft As Boolean, ByRef heroExploding As Boolean)
         'Sub used to reset the game
-        Dim directionDecider, xy, index As Integer
+        Dim directionDecider, comparisonIndex, index As Integer
 
         'find random start location for fuel, set new fuel direction
         Dim fuelFinder As New Random
@@ -33,13 +33,13 @@ Public Class StartOver
             ' Each rock is kept at least 100 pixels sideways from the one before it. Rock 0 is
             ' compared with rock 10, so the spacing wraps around.
             If index <> 0 Then
-                xy = index - 1
+                comparisonIndex = index - 1
             Else
-                xy = 10
+                comparisonIndex = 10
             End If
             Do
                 rockPosition(index).X = fuelFinder.Next(0, 925)
-            Loop Until Math.Abs(rockPosition(index).X - (rockPosition(xy).X)) >= 100
+            Loop Until Math.Abs(rockPosition(index).X - (rockPosition(comparisonIndex).X)) >= 100
         Next
 
         ' Next(0, 3) returns 0, 1 or 2, so exactly one of the branches below runs.

@@ -470,7 +470,7 @@ Partial Public Class JetpackForm
                 e.Graphics.DrawRectangle(New Pen(Color.Gray, 10), New Rectangle(308, 370, 400, 90))
                 ' The name box is 400 px wide. A name that measures wider loses its last
                 ' character on each paint until it fits.
-                Dim nameSize As SizeF = CType(e.Graphics.MeasureString(playerName, New Font("Kabel Bk BT", 50, FontStyle.Bold)), SizeF)
+                Dim nameSize As SizeF = e.Graphics.MeasureString(playerName, New Font("Kabel Bk BT", 50, FontStyle.Bold))
                 If nameSize.Width > 400 Then
                     playerName = playerName.Remove(playerName.Length - 1, 1)
                 End If
@@ -511,47 +511,47 @@ Partial Public Class JetpackForm
                         ' check.
                         If topNames(count) <> "" Then
                             If CDbl(topScores(count)) / 60 < 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 608, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 608, topScoreY)
                             ElseIf CDbl(topScores(count)) / 60 >= 10 AndAlso CDbl(topScores(count)) / 60 < 100 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 584, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 584, topScoreY)
                             Else
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 560, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 560, topScoreY)
                             End If
                             e.Graphics.DrawString(":", New Font("Times New Roman", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 639, topScoreY)
                             If CDbl(topScores(count)) Mod 60 >= 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
                             Else
-                                e.Graphics.DrawString("0" & Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
+                                e.Graphics.DrawString("0" & Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
                             End If
                         End If
                     Else
                         If changeColors = True Then
                             If CDbl(topScores(count)) / 60 < 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 608, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 608, topScoreY)
                             ElseIf CDbl(topScores(count)) / 60 >= 10 AndAlso CDbl(topScores(count)) / 60 < 100 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 584, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 584, topScoreY)
                             Else
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 560, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 560, topScoreY)
                             End If
                             e.Graphics.DrawString(":", New Font("Times New Roman", 30, FontStyle.Bold), New SolidBrush(Color.White), 639, topScoreY)
                             If CDbl(topScores(count)) Mod 60 >= 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 658, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 658, topScoreY)
                             Else
-                                e.Graphics.DrawString("0" & Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 658, topScoreY)
+                                e.Graphics.DrawString("0" & Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.White), 658, topScoreY)
                             End If
                         Else
                             If CDbl(topScores(count)) / 60 < 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 608, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 608, topScoreY)
                             ElseIf CDbl(topScores(count)) / 60 >= 10 AndAlso CDbl(topScores(count)) / 60 < 100 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 584, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 584, topScoreY)
                             Else
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) / 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 560, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) / 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 560, topScoreY)
                             End If
                             e.Graphics.DrawString(":", New Font("Times New Roman", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 639, topScoreY)
                             If CDbl(topScores(count)) Mod 60 >= 10 Then
-                                e.Graphics.DrawString(Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
+                                e.Graphics.DrawString(Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
                             Else
-                                e.Graphics.DrawString("0" & Math.Floor(CDbl(CDbl(topScores(count)) Mod 60)), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
+                                e.Graphics.DrawString("0" & Math.Floor(CDbl(topScores(count)) Mod 60), New Font("Kabel Bk BT", 30, FontStyle.Bold), New SolidBrush(Color.Gray), 658, topScoreY)
                             End If
                         End If
                     End If

@@ -228,10 +228,10 @@ Partial Public Class JetpackForm
                     ' Health starts at 3. The hit that brings it to exactly 0 starts the
                     ' explosion instead of the collide sound.
                     If healthAmount <> 0 Then
-                        playSound("collide.wav", 0, 1)
+                        PlaySound("collide.wav", 0, 1)
                     Else
                         heroExploding = True
-                        playSound("explode.wav", 0, 1)
+                        PlaySound("explode.wav", 0, 1)
                     End If
                 End If
             End If
@@ -244,7 +244,7 @@ Partial Public Class JetpackForm
                 ' A pickup adds 285 but is capped at the starting maximum of 1000, which fills
                 ' the 100 px fuel bar.
                 fuelAmount += 285
-                playSound("fuel_beep.wav", 0, 1)
+                PlaySound("fuel_beep.wav", 0, 1)
                 If fuelAmount > 1000 Then
                     fuelAmount = 1000
                 End If
@@ -265,7 +265,7 @@ Partial Public Class JetpackForm
         ' The first game-over tick plays the sound and reads the score file once. frameCounter
         ' was set to 0 just before GameLoopTimer stopped.
         If frameCounter = 0 Then 'gui stuff handled with different variables
-            playSound("game_over.wav", 0, 1)
+            PlaySound("game_over.wav", 0, 1)
             scorePlacement = 10
             ' Opened relative to the current directory. At least 20 lines are read.
             Dim sr As StreamReader = File.OpenText("top_scores.dat")

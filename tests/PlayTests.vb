@@ -1,7 +1,7 @@
 Imports System.IO
 
-''' <summary>One test for each job in the game, driven through JetpackForm.</summary>
-Public Class JobTests
+''' <summary>One test for each part of the game as a player meets it, driven through JetpackForm.</summary>
+Public Class PlayTests
 
     <Fact>
     Sub StartShowsTheTitleAndEnterStartsTheGame()
